@@ -85,7 +85,7 @@ Public Class Application
         Grid.ReadOnly = True
         Grid.AllowUserToAddRows = False
         Grid.RowHeadersWidth = 56
-        Size(Sheet.LastRowNum + 21, 5)
+        Grow(Sheet.LastRowNum + 21, 5)
         For Each Row As IRow In Sheet
             For Each Cell As ICell In Row.Cells
                 CellValue(Cell.RowIndex + 1, Cell.ColumnIndex + 1) = ValueOf(Cell)
@@ -115,7 +115,7 @@ Public Class Application
     ''' Grows the grid to at least Rows rows and Columns columns, with row numbers and column
     ''' letters in its headers.
     ''' </summary>
-    Private Sub Size(ByVal Rows As Integer, ByVal Columns As Integer)
+    Private Sub Grow(ByVal Rows As Integer, ByVal Columns As Integer)
         Dim i As Integer
         If Columns > Grid.ColumnCount Then Grid.ColumnCount = Columns
         If Rows > Grid.RowCount Then Grid.RowCount = Rows
@@ -134,7 +134,7 @@ Public Class Application
             Return Grid(ColumnIndex - 1, RowIndex - 1).Value
         End Get
         Set(ByVal value As Object)
-            Size(RowIndex, ColumnIndex)
+            Grow(RowIndex, ColumnIndex)
             Grid(ColumnIndex - 1, RowIndex - 1).Value = value
         End Set
     End Property

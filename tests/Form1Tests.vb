@@ -78,18 +78,12 @@ Public Class Form1Tests
         OnUi(Sub()
                  Start()
                  Open(Book("moto.xls", {"code"}), Book("saki.xls", {"code"}))
-                 Drag("moto.xls", 3, 1, 10, 1)
-                 Press("OK")
-                 Click(Main.Label7)
-                 Drag("saki.xls", 2, 2, 2, 5)
-                 Press("OK")
-                 Click(Main.Label5)
+                 Pick("moto.xls", 3, 1, 10, 1, Main.Label7)
+                 Pick("saki.xls", 2, 2, 2, 5, Main.Label5)
                  Assert.Equal("3行～10行", Main.Label7.Text)
                  Assert.Equal("2列～5列", Main.Label5.Text)
 
-                 Drag("moto.xls", 2, 1, 3, 2)
-                 Press("OK")
-                 Click(Main.Label7)
+                 Pick("moto.xls", 2, 1, 3, 2, Main.Label7)
                  Assert.Equal("3行～10行", Main.Label7.Text)
                  Assert.Equal({"検索範囲選択:OK", "検索範囲選択:OK", "検索範囲選択:OK", "検索範囲（１行もしくは１列）が選択されていません"}, Seen)
              End Sub)
@@ -100,12 +94,8 @@ Public Class Form1Tests
         OnUi(Sub()
                  Start()
                  Open(Book("moto.xls", {"code", "sub", "price"}, {"A", 1, 100}), Book("saki.xls", {"name", "code", "sub", "price"}, {"x", "A", 1}))
-                 Drag("moto.xls", 2, 1, 2, 1)
-                 Press("OK")
-                 Click(Main.Label7)
-                 Drag("saki.xls", 2, 2, 2, 2)
-                 Press("OK")
-                 Click(Main.Label5)
+                 Pick("moto.xls", 2, 1, Main.Label7)
+                 Pick("saki.xls", 2, 2, Main.Label5)
                  Pick("moto.xls", 2, 1, Main.Label1)
                  Pick("moto.xls", 2, 2, Main.Label8)
                  Pick("moto.xls", 2, 2, Main.Label12)
@@ -134,12 +124,8 @@ Public Class Form1Tests
                  Start()
                  Open(Book("moto.xls", {"code", "sub", "price"}, {"A", 1, 100}, {"B", 1, 200}, {"C", 2, 300}, {"C", 2, 350}, {"E", 1, 500}, {"E", 1, 600}, {"C", 1, 999}, {"B", 1, 200}), _
                       Book("saki.xls", {"name", "code", "sub", "price"}, {"x", "B", 1}, {"y", "A", 1}, {"z", "D", 1, "keep"}, {"w", "C", 2}, {"v", "E", 1, "old"}))
-                 Drag("moto.xls", 2, 1, 9, 1)
-                 Press("OK")
-                 Click(Main.Label7)
-                 Drag("saki.xls", 2, 2, 6, 2)
-                 Press("OK")
-                 Click(Main.Label5)
+                 Pick("moto.xls", 2, 1, 9, 1, Main.Label7)
+                 Pick("saki.xls", 2, 2, 6, 2, Main.Label5)
                  Pick("moto.xls", 2, 1, Main.Label1)
                  Pick("moto.xls", 2, 2, Main.Label8)
                  Pick("moto.xls", 2, 3, Main.Label13)
@@ -162,12 +148,8 @@ Public Class Form1Tests
         OnUi(Sub()
                  Start()
                  Open(Book("moto.xls", {"code", "A", "B"}, {"price", 10, 20}), Book("saki.xls", {"code", "B", "A", "Z"}, {}, {"price", Nothing, Nothing, "keep"}))
-                 Drag("moto.xls", 1, 2, 1, 3)
-                 Press("OK")
-                 Click(Main.Label7)
-                 Drag("saki.xls", 1, 2, 1, 4)
-                 Press("OK")
-                 Click(Main.Label5)
+                 Pick("moto.xls", 1, 2, 1, 3, Main.Label7)
+                 Pick("saki.xls", 1, 2, 1, 4, Main.Label5)
                  Pick("moto.xls", 1, 2, Main.Label1)
                  Pick("moto.xls", 2, 2, Main.Label13)
                  Pick("saki.xls", 1, 2, Main.Label20)
@@ -219,10 +201,15 @@ Public Class Form1Tests
     End Sub
 
     ''' <summary>
-    ''' Selects one cell in the workbook's window, then clicks the form's field for it and OK.
+    ''' Selects one cell, or a block, in the workbook's window, then clicks the form's field for it
+    ''' and OK.
     ''' </summary>
     Private Sub Pick(ByVal Book As String, ByVal Row As Integer, ByVal Column As Integer, ByVal Target As Label)
-        Drag(Book, Row, Column, Row, Column)
+        Pick(Book, Row, Column, Row, Column, Target)
+    End Sub
+
+    Private Sub Pick(ByVal Book As String, ByVal Top As Integer, ByVal Left As Integer, ByVal Bottom As Integer, ByVal Right As Integer, ByVal Target As Label)
+        Drag(Book, Top, Left, Bottom, Right)
         Press("OK")
         Click(Target)
     End Sub
