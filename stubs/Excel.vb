@@ -33,10 +33,7 @@ Public Class Application
         End Get
     End Property
 
-    Public Property Visible() As Boolean
-        Get
-            Return Window IsNot Nothing AndAlso Window.Visible
-        End Get
+    Public WriteOnly Property Visible() As Boolean
         Set(ByVal value As Boolean)
             Window.Visible = value
         End Set
