@@ -82,12 +82,13 @@ Public Class Application
         Grid.ReadOnly = True
         Grid.AllowUserToAddRows = False
         Grid.RowHeadersWidth = 56
-        Grow(Sheet.LastRowNum + 21, 5)
+        Grow(Sheet.LastRowNum + 21, 1)
         For Each Row As IRow In Sheet
             For Each Cell As ICell In Row.Cells
                 CellValue(Cell.RowIndex + 1, Cell.ColumnIndex + 1) = ValueOf(Cell)
             Next
         Next
+        Grow(0, Grid.ColumnCount + 4)
         Window = New Form()
         Window.Text = IO.Path.GetFileName(Filename)
         Window.Size = New Drawing.Size(480, 360)
@@ -109,18 +110,20 @@ Public Class Application
     End Function
 
     ''' <summary>
-    ''' Grows the grid to at least Rows rows and Columns columns, with row numbers and column
-    ''' letters in its headers.
+    ''' Grows the grid to at least Rows rows and Columns columns, and heads only the new ones with
+    ''' their row numbers and column letters.
     ''' </summary>
     Private Sub Grow(ByVal Rows As Integer, ByVal Columns As Integer)
         Dim i As Integer
-        If Columns > Grid.ColumnCount Then Grid.ColumnCount = Columns
-        If Rows > Grid.RowCount Then Grid.RowCount = Rows
-        For i = 0 To Grid.ColumnCount - 1
+        Dim First As Integer = Grid.ColumnCount
+        If Columns > First Then Grid.ColumnCount = Columns
+        For i = First To Grid.ColumnCount - 1
             Grid.Columns(i).HeaderText = ColumnName(i + 1)
             Grid.Columns(i).SortMode = DataGridViewColumnSortMode.NotSortable
         Next
-        For i = 0 To Grid.RowCount - 1
+        First = Grid.RowCount
+        If Rows > First Then Grid.RowCount = Rows
+        For i = First To Grid.RowCount - 1
             Grid.Rows(i).HeaderCell.Value = CStr(i + 1)
         Next
     End Sub
