@@ -70,7 +70,7 @@ Public Class Form1
     Private ObjMutex As System.Threading.Mutex
 
     Private Sub Label7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label7.Click
-        Dim Gyou2, Retu2, Strstr As Integer
+        Dim Gyou1, Retu1, Gyou2, Retu2, Strstr As Integer
         Dim StrText As String
         Dim StrLabel As String
         Dim Sheet As Worksheet
@@ -97,19 +97,21 @@ Public Class Form1
 
         Sheet = xlsheet
 
-        TopRow = xlApp.Selection.Rows(1).Row
+        Gyou1 = xlApp.Selection.Rows(1).Row
         Gyou2 = xlApp.Selection.Rows(xlApp.Selection.Rows.Count).Row
-        TopCol = xlApp.Selection.Columns(1).Column
+        Retu1 = xlApp.Selection.Columns(1).Column
         Retu2 = xlApp.Selection.Columns(xlApp.Selection.Columns.Count).Column
 
         ' A single cell passes the first test and counts as a one-column range. Example: rows 3 to
-        ' 10 in one column give DataCnt 8. Any other shape leaves DataCnt and RowColFlag1 at their
-        ' previous values.
-        If Me.TopCol = Retu2 Then
+        ' 10 in one column give DataCnt 8. Any other shape leaves TopRow, TopCol, DataCnt and
+        ' RowColFlag1 at their previous values.
+        If Retu1 = Retu2 Then
+            Me.TopRow = Gyou1 : Me.TopCol = Retu1
             Me.Label7.Text = Me.TopRow & "行～" & Gyou2 & "行"
             Me.DataCnt = Gyou2 - Me.TopRow + 1
             RowColFlag1 = True
-        ElseIf Me.TopRow = Gyou2 Then
+        ElseIf Gyou1 = Gyou2 Then
+            Me.TopRow = Gyou1 : Me.TopCol = Retu1
             Me.Label7.Text = Me.TopCol & "列～" & Retu2 & "列"
             Me.DataCnt = Retu2 - Me.TopCol + 1
             RowColFlag1 = False
@@ -122,7 +124,7 @@ Public Class Form1
     End Sub
 
     Private Sub Label5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label5.Click
-        Dim Gyou2, Retu2 As Integer
+        Dim Gyou1, Retu1, Gyou2, Retu2 As Integer
         Dim StrText As String
         Dim StrLabel As String
         Dim Strstr As Integer
@@ -146,17 +148,19 @@ Public Class Form1
         Kform3(StrLabel, StrText, Strstr)
         Sheet = xlsheet
 
-        TopRow2 = xlApp2.Selection.Rows(1).Row
+        Gyou1 = xlApp2.Selection.Rows(1).Row
         Gyou2 = xlApp2.Selection.Rows(xlApp2.Selection.Rows.Count).Row
-        TopCol2 = xlApp2.Selection.Columns(1).Column
+        Retu1 = xlApp2.Selection.Columns(1).Column
         Retu2 = xlApp2.Selection.Columns(xlApp2.Selection.Columns.Count).Column
 
         ' Same rules as the source range, stored in TopRow2, TopCol2, DataCnt2 and RowColFlag2.
-        If Me.TopCol2 = Retu2 Then
+        If Retu1 = Retu2 Then
+            Me.TopRow2 = Gyou1 : Me.TopCol2 = Retu1
             Me.Label5.Text = Me.TopRow2 & "行～" & Gyou2 & "行"
             Me.DataCnt2 = Gyou2 - Me.TopRow2 + 1
             RowColFlag2 = True
-        ElseIf Me.TopRow2 = Gyou2 Then
+        ElseIf Gyou1 = Gyou2 Then
+            Me.TopRow2 = Gyou1 : Me.TopCol2 = Retu1
             Me.Label5.Text = Me.TopCol2 & "列～" & Retu2 & "列"
             Me.DataCnt2 = Retu2 - Me.TopCol2 + 1
             RowColFlag2 = False
@@ -324,10 +328,11 @@ ErrorTrap:
                     j = 1
                     Do
                         If MotoSel(j) <> 0 Then
-                            ' Key cells are joined as text in slot order 1 to 3, and unset slots
+                            ' Key cells are joined as text in slot order 1 to 3, each after a tab
+                            ' so that different keys cannot join to the same text, and unset slots
                             ' are skipped. The pairing check above keeps both sides using the same
                             ' slots.
-                            moto(i) = moto(i) & xlApp.Cells(MotoSel(j), TopCol + i).value
+                            moto(i) = moto(i) & vbTab & xlApp.Cells(MotoSel(j), TopCol + i).value
                         End If
                         j = j + 1
                     Loop While j <= 3
@@ -341,7 +346,7 @@ ErrorTrap:
                     j = 1
                     Do
                         If MotoSel(j) <> 0 Then
-                            moto(i) = moto(i) & xlApp.Cells(TopRow + i, MotoSel(j)).value
+                            moto(i) = moto(i) & vbTab & xlApp.Cells(TopRow + i, MotoSel(j)).value
                         End If
                         j = j + 1
                     Loop While j <= 3
@@ -358,7 +363,7 @@ ErrorTrap:
                     j = 1
                     Do
                         If SakiSel(j) <> 0 Then
-                            saki(i) = saki(i) & xlApp2.Cells(SakiSel(j), TopCol2 + i).value
+                            saki(i) = saki(i) & vbTab & xlApp2.Cells(SakiSel(j), TopCol2 + i).value
                         End If
                         j = j + 1
                     Loop While j <= 3
@@ -371,7 +376,7 @@ ErrorTrap:
                     j = 1
                     Do
                         If SakiSel(j) <> 0 Then
-                            saki(i) = saki(i) & xlApp2.Cells(TopRow2 + i, SakiSel(j)).value
+                            saki(i) = saki(i) & vbTab & xlApp2.Cells(TopRow2 + i, SakiSel(j)).value
                         End If
                         j = j + 1
                     Loop While j <= 3
@@ -675,6 +680,7 @@ ErrorTrap:
         OpenFileDialog1.Filter = "Excel files (*.xls)|*.xls"
 
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+            MRComObject(xlApp)
             xlApp = CreateObject("Excel.Application")
             xlApp.Workbooks.Open(OpenFileDialog1.FileName)
             dir = OpenFileDialog1.FileName.Length
@@ -697,6 +703,7 @@ ErrorTrap:
         OpenFileDialog1.Filter = "Excel files (*.xls)|*.xls"
 
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+            MRComObject(xlApp2)
             xlApp2 = CreateObject("Excel.Application")
             xlApp2.Workbooks.Open(OpenFileDialog1.FileName)
             dir = OpenFileDialog1.FileName.Length

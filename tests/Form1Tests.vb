@@ -122,10 +122,10 @@ Public Class Form1Tests
     Public Sub Copy_ByColumnRanges_WritesEachMatch_AndAsksBetweenDifferentValues()
         OnUi(Sub()
                  Start()
-                 Open(Book("moto.xls", {"code", "sub", "price"}, {"A", 1, 100}, {"B", 1, 200}, {"C", 2, 300}, {"C", 2, 350}, {"E", 1, 500}, {"E", 1, 600}, {"C", 1, 999}, {"B", 1, 200}), _
-                      Book("saki.xls", {"name", "code", "sub", "price"}, {"x", "B", 1}, {"y", "A", 1}, {"z", "D", 1, "keep"}, {"w", "C", 2}, {"v", "E", 1, "old"}))
-                 Pick("moto.xls", 2, 1, 9, 1, Main.Label7)
-                 Pick("saki.xls", 2, 2, 6, 2, Main.Label5)
+                 Open(Book("moto.xls", {"code", "sub", "price"}, {"A", 1, 100}, {"B", 1, 200}, {"C", 2, 300}, {"C", 2, 350}, {"E", 1, 500}, {"E", 1, 600}, {"C", 1, 999}, {"B", 1, 200}, {"C", 12, 777}), _
+                      Book("saki.xls", {"name", "code", "sub", "price"}, {"x", "B", 1}, {"y", "A", 1}, {"z", "D", 1, "keep"}, {"w", "C", 2}, {"v", "E", 1, "old"}, {"u", "C1", 2}))
+                 Pick("moto.xls", 2, 1, 10, 1, Main.Label7)
+                 Pick("saki.xls", 2, 2, 7, 2, Main.Label5)
                  Pick("moto.xls", 2, 1, Main.Label1)
                  Pick("moto.xls", 2, 2, Main.Label8)
                  Pick("moto.xls", 2, 3, Main.Label13)
@@ -135,10 +135,10 @@ Public Class Form1Tests
                  Seen.Clear()
 
                  ' w's matches carry 300 and 350: 次 moves to 350, which OK writes. v's carry 500 and
-                 ' 600, and キャンセル keeps its value.
+                 ' 600, and キャンセル keeps its value. u's keys C1, 2 are not the source's C, 12.
                  Press("次", "OK", "キャンセル")
                  Click(Main.Button9)
-                 Assert.Equal({"200", "100", "keep", "350", "old"}, From Row In {2, 3, 4, 5, 6} Select Value("saki.xls", Row, 4))
+                 Assert.Equal({"200", "100", "keep", "350", "old", Nothing}, From Row In {2, 3, 4, 5, 6, 7} Select Value("saki.xls", Row, 4))
                  Assert.Equal(Enumerable.Repeat("検索結果:OK,次,キャンセル", 3), Seen)
              End Sub)
     End Sub
