@@ -73,7 +73,6 @@ Public Class Form1
         Dim Gyou1, Retu1, Gyou2, Retu2, Strstr As Integer
         Dim StrText As String
         Dim StrLabel As String
-        Dim Sheet As Worksheet
 
         ' DoWork reads AppFlag to decide which Excel to watch, so it must be set before
         ' RunWorkerAsync.
@@ -94,8 +93,6 @@ Public Class Form1
         Strstr = 1
         ' The dialog is modal, so the selection is read only after the user confirms.
         Kform3(StrLabel, StrText, Strstr)
-
-        Sheet = xlsheet
 
         Gyou1 = xlApp.Selection.Rows(1).Row
         Gyou2 = xlApp.Selection.Rows(xlApp.Selection.Rows.Count).Row
@@ -119,8 +116,6 @@ Public Class Form1
             MessageBox.Show("検索範囲（１行もしくは１列）が選択されていません", "再入力")
         End If
 
-        Sheet = Nothing
-
     End Sub
 
     Private Sub Label5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label5.Click
@@ -128,7 +123,6 @@ Public Class Form1
         Dim StrText As String
         Dim StrLabel As String
         Dim Strstr As Integer
-        Dim Sheet As Worksheet
 
         AppFlag = True
 
@@ -146,7 +140,6 @@ Public Class Form1
         StrLabel = "検索範囲選択"
         Strstr = 1
         Kform3(StrLabel, StrText, Strstr)
-        Sheet = xlsheet
 
         Gyou1 = xlApp2.Selection.Rows(1).Row
         Gyou2 = xlApp2.Selection.Rows(xlApp2.Selection.Rows.Count).Row
@@ -167,8 +160,6 @@ Public Class Form1
         Else
             MessageBox.Show("検索範囲（１行もしくは１列）が選択されていません", "再入力")
         End If
-
-        Sheet = Nothing
     End Sub
 
     Private Sub Label1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label1.Click
@@ -288,14 +279,11 @@ ErrorTrap:
 
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
         Dim i, j, k, l, sobunF As Integer
-        ' FuyouF stays True and serves as the True label in the Select Case blocks below.
-        Dim FuyouF As Boolean : FuyouF = True
         Dim Change As String
         ' Sized DataCnt + 1. Only indices 0 to DataCnt - 1 are filled.
         Dim moto(DataCnt) As String
-        Dim saki() As String
+        Dim saki(DataCnt2) As String
         Dim sobun(DataCnt) As String
-        ReDim saki(DataCnt2)
         Dim StrLabel1 As String
         Dim Sakitx As String
 
@@ -340,7 +328,7 @@ ErrorTrap:
                     sobun(i) = xlApp.Cells(MotoSel(4), TopCol + i).value
                     i = i + 1
                 Loop
-            Case FuyouF
+            Case True
                 i = 0
                 Do While i <= DataCnt - 1
                     j = 1
@@ -370,7 +358,7 @@ ErrorTrap:
 
                     i = i + 1
                 Loop
-            Case FuyouF
+            Case True
                 i = 0
                 Do While i <= DataCnt2 - 1
                     j = 1
@@ -409,7 +397,7 @@ ErrorTrap:
                 Select Case RowColFlag2
                     Case False
                         xlApp2.Cells(SakiSel(4), TopCol2 + i).value = Change
-                    Case FuyouF
+                    Case True
                         xlApp2.Cells(TopRow2 + i, SakiSel(4)).value = Change
                 End Select
             ElseIf k > 1 Then
@@ -433,7 +421,7 @@ ErrorTrap:
                             Select Case RowColFlag1
                                 Case False
                                     xlApp.Cells(MotoSel(4), TopCol + j).Activate()
-                                Case FuyouF
+                                Case True
                                     xlApp.Cells(TopRow + j, MotoSel(4)).Activate()
                             End Select
 
@@ -449,7 +437,7 @@ ErrorTrap:
                                         ' Exit Do leaves only the inner walk. The outer loop then
                                         ' ends because Kakunin is 1.
                                         Exit Do
-                                    Case FuyouF
+                                    Case True
                                         xlApp2.Cells(TopRow2 + i, SakiSel(4)).value = sobun(j)
                                         Exit Do
                                 End Select
@@ -459,7 +447,7 @@ ErrorTrap:
                         End If
                         j = j + 1
                     Loop
-                Loop Until Kakunin = 1 Or 3 = Kakunin
+                Loop Until Kakunin = 1 Or Kakunin = 3
             End If
             i = i + 1
         Loop
