@@ -70,9 +70,9 @@ Public Class Form1
     Private ObjMutex As System.Threading.Mutex
 
     Private Sub Label7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label7.Click
-        Dim Gyou1, Retu1, Gyou2, Retu2, Strstr As Integer
+        Dim Gyou1, Retu1, Gyou2, Retu2, BotStyle As Integer
         Dim StrText As String
-        Dim StrLabel As String
+        Dim StrTitle As String
 
         ' DoWork reads AppFlag to decide which Excel to watch, so it must be set before
         ' RunWorkerAsync.
@@ -89,10 +89,10 @@ Public Class Form1
         Timer1.Enabled = True
 
         StrText = "一つの検索範囲（１行もしくは１列）をドラッグして選択してください。"
-        StrLabel = "検索範囲選択"
-        Strstr = 1
+        StrTitle = "検索範囲選択"
+        BotStyle = 1
         ' The dialog is modal, so the selection is read only after the user confirms.
-        Kform3(StrLabel, StrText, Strstr)
+        Kform3(StrTitle, StrText, BotStyle)
 
         Gyou1 = xlApp.Selection.Rows(1).Row
         Gyou2 = xlApp.Selection.Rows(xlApp.Selection.Rows.Count).Row
@@ -121,8 +121,8 @@ Public Class Form1
     Private Sub Label5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label5.Click
         Dim Gyou1, Retu1, Gyou2, Retu2 As Integer
         Dim StrText As String
-        Dim StrLabel As String
-        Dim Strstr As Integer
+        Dim StrTitle As String
+        Dim BotStyle As Integer
 
         AppFlag = True
 
@@ -137,9 +137,9 @@ Public Class Form1
         Timer1.Enabled = True
 
         StrText = "検索範囲（行範囲もしくは列範囲）をドラッグして選択してください。"
-        StrLabel = "検索範囲選択"
-        Strstr = 1
-        Kform3(StrLabel, StrText, Strstr)
+        StrTitle = "検索範囲選択"
+        BotStyle = 1
+        Kform3(StrTitle, StrText, BotStyle)
 
         Gyou1 = xlApp2.Selection.Rows(1).Row
         Gyou2 = xlApp2.Selection.Rows(xlApp2.Selection.Rows.Count).Row
@@ -191,7 +191,7 @@ ErrorTrap:
         Exit Sub
     End Sub
 
-    Private Sub Label12_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label12.Click
+    Private Sub Label12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Label12.Click
         On Error GoTo ErrorTrap
 
         MotoSel(3) = 0
@@ -278,13 +278,13 @@ ErrorTrap:
     End Sub
 
     Private Sub Button9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button9.Click
-        Dim i, j, k, l, sobunF As Integer
+        Dim i, j, k, BotStyle, sobunF As Integer
         Dim Change As String
         ' Sized DataCnt + 1. Only indices 0 to DataCnt - 1 are filled.
         Dim moto(DataCnt) As String
         Dim saki(DataCnt2) As String
         Dim sobun(DataCnt) As String
-        Dim StrLabel1 As String
+        Dim StrTitle As String
         Dim Sakitx As String
 
         On Error GoTo ErrorTrap
@@ -407,8 +407,8 @@ ErrorTrap:
                 Else
                     Sakitx = "コピー先" & TopRow2 + i & "行の照合値が複数見つかりました。コピー元のアクティブセルを確認して、変更するなら「次」をクリックして選択してください。"
                 End If
-                StrLabel1 = "検索結果"
-                l = 3
+                StrTitle = "検索結果"
+                BotStyle = 3
 
                 ' Walks the matching source cells in order and activates each one as the
                 ' candidate. Kakunin 1 writes that candidate. Kakunin 3 cancels and leaves the
@@ -428,7 +428,7 @@ ErrorTrap:
                             ' SelSitei leaves this button reading clear, so its text is reset
                             ' before each prompt.
                             Appform3.Button3.Text = "キャンセル"
-                            Kform3(StrLabel1, Sakitx, l)
+                            Kform3(StrTitle, Sakitx, BotStyle)
 
                             If Kakunin = 1 Then
                                 Select Case RowColFlag2
@@ -461,12 +461,12 @@ ErrorTrap:
 
     ''' <summary>
     ''' Asks the user to pick one cell and records its row or column in slot KenInnsu. MotoSaki
-    ''' False means the source side. BotSty 2 adds Button3 as a clear button, which returns Kakunin
+    ''' False means the source side. BotStyle 2 adds Button3 as a clear button, which returns Kakunin
     ''' 3 and unsets the slot.
     ''' </summary>
-    Private Sub SelSitei(ByVal MotoSaki As Boolean, ByVal KenInnsu As Integer, ByVal BotSty As Integer)
+    Private Sub SelSitei(ByVal MotoSaki As Boolean, ByVal KenInnsu As Integer, ByVal BotStyle As Integer)
         Dim StrText As String
-        Dim StrLabel As String
+        Dim StrTitle As String
 
         On Error GoTo ErrorTrap
 
@@ -474,9 +474,9 @@ ErrorTrap:
         Timer1.Enabled = True
 
         StrText = "一つの検索(コピー)セルを選択してください。"
-        StrLabel = "検索(コピー)セル選択"
+        StrTitle = "検索(コピー)セル選択"
         Appform3.Button3.Text = "クリアー"
-        Kform3(StrLabel, StrText, BotSty)
+        Kform3(StrTitle, StrText, BotStyle)
 
         If MotoSaki = False Then
             Select Case KenInnsu
@@ -621,11 +621,10 @@ ErrorTrap:
     End Sub
 
     ''' <summary>
-    ''' The first argument becomes the dialog's title and the second its Label1 text. Callers pass
-    ''' label then text, in that order. BotStyle 1 shows Button1 only, 2 adds Button3, and 3 shows
-    ''' all three buttons.
+    ''' StrTitle becomes the dialog's title and StrText its Label1 text. BotStyle 1 shows Button1
+    ''' only, 2 adds Button3, and 3 shows all three buttons.
     ''' </summary>
-    Private Function Kform3(ByVal StrText As String, ByVal StrLabel As String, _
+    Private Function Kform3(ByVal StrTitle As String, ByVal StrText As String, _
                ByVal BotStyle As Integer) As Integer
 
         Select Case BotStyle
@@ -646,8 +645,8 @@ ErrorTrap:
         ' Reset before showing so an earlier answer is not read as this one.
         Kakunin = 0
 
-        Appform3.Label1.Text = StrLabel
-        Appform3.Text = StrText
+        Appform3.Label1.Text = StrText
+        Appform3.Text = StrTitle
         Appform3.ShowDialog()
         ' Waits until an answer is set in Kakunin or F3Flag is raised.
         Do
@@ -662,21 +661,21 @@ ErrorTrap:
     End Function
 
     Private Sub Button7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button7.Click
-        Dim dir As Integer
+        Dim NameLen As Integer
         Dim sName As String
-        Dim Tmp As Integer
+        Dim LastSep As Integer
         OpenFileDialog1.Filter = "Excel files (*.xls)|*.xls"
 
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             MRComObject(xlApp)
             xlApp = CreateObject("Excel.Application")
             xlApp.Workbooks.Open(OpenFileDialog1.FileName)
-            dir = OpenFileDialog1.FileName.Length
-            Tmp = OpenFileDialog1.FileName.LastIndexOf("\")
+            NameLen = OpenFileDialog1.FileName.Length
+            LastSep = OpenFileDialog1.FileName.LastIndexOf("\")
             ' Drops the folder and the four-character ".xls" extension. Example: "C:\d\book.xls"
             ' has length 13 and its last backslash at index 4, so 13 - 4 - 5 = 4 characters give
             ' "book".
-            sName = OpenFileDialog1.FileName.Substring(Tmp + 1, dir - Tmp - 5)
+            sName = OpenFileDialog1.FileName.Substring(LastSep + 1, NameLen - LastSep - 5)
             Label2.Text = sName
 
             xlsheet = xlApp.Worksheets(1)
@@ -685,18 +684,18 @@ ErrorTrap:
     End Sub
 
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.Click
-        Dim dir As Integer
+        Dim NameLen As Integer
         Dim sName As String
-        Dim Tmp As Integer
+        Dim LastSep As Integer
         OpenFileDialog1.Filter = "Excel files (*.xls)|*.xls"
 
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             MRComObject(xlApp2)
             xlApp2 = CreateObject("Excel.Application")
             xlApp2.Workbooks.Open(OpenFileDialog1.FileName)
-            dir = OpenFileDialog1.FileName.Length
-            Tmp = OpenFileDialog1.FileName.LastIndexOf("\")
-            sName = OpenFileDialog1.FileName.Substring(Tmp + 1, dir - Tmp - 5)
+            NameLen = OpenFileDialog1.FileName.Length
+            LastSep = OpenFileDialog1.FileName.LastIndexOf("\")
+            sName = OpenFileDialog1.FileName.Substring(LastSep + 1, NameLen - LastSep - 5)
             Label3.Text = sName
 
             xlsheet = xlApp2.Worksheets(1)
